@@ -150,9 +150,9 @@ Partial Class FrmPrint
         strLoginUserNo = Session("Login_UserNo")
 
         ' Converts the ROC default year to a Gregorian year by adding 1911, then appends
-        ' today's month and day. Year 113 gives 2024 followed by today's "MM/dd". Plan and
-        ' outlay lookups use this as their base date.
-        strLoadBaseDate = CStr(intDefYear + 1911) & Format(Date.Today.Date, "MM/dd")
+        ' "/" and today's month and day. Year 113 gives "2024/" followed by today's "MM/dd".
+        ' Plan and outlay lookups use this as their base date.
+        strLoadBaseDate = CStr(intDefYear + 1911) & "/" & Format(Date.Today.Date, "MM/dd")
 
 
         Dim MenuID As String         ''--作業項目代碼
