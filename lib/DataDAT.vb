@@ -4,9 +4,11 @@ Namespace DB.SystemData.DAT
         Public Function GetMenuModeDT(ByVal menuId As String) As SortedList
             Dim list As New SortedList(StringComparer.OrdinalIgnoreCase)
             Dim dt As DataTable = GetDT("SELECT PK_MnuNo, mnuName, mnuMode FROM menu WHERE PK_MnuNo=@p0", menuId)
-            For Each c As DataColumn In dt.Columns
-                If dt.Rows.Count > 0 Then list(c.ColumnName) = dt.Rows(0)(c)
-            Next
+            If dt.Rows.Count > 0 Then
+                For Each c As DataColumn In dt.Columns
+                    list(c.ColumnName) = dt.Rows(0)(c)
+                Next
+            End If
             Return list
         End Function
     End Module
