@@ -200,8 +200,10 @@ Namespace BIZ.Cash.DAT
                         Throw New ArgumentException("No report named " & rptName)
                 End Select
             End If
+            Dim textColumns As String = String.Join(",", From i In Enumerable.Range(0, dt.Columns.Count)
+                                                         Where dt.Columns(i).DataType Is GetType(String) Select CStr(i + 1))
             ShowExcelObj.ShowExcel(dt, If(fileName = "", rptName & ".xls", fileName), If(title = "", caption, title), True, Nothing, False,
-                                   Nothing, 1, 0, "1", Nothing, Nothing, Nothing)
+                                   Nothing, 1, 0, textColumns, Nothing, Nothing, Nothing)
             Dim ds As New DataSet
             ds.Tables.Add(dt)
             Return ds

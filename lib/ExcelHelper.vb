@@ -7,7 +7,7 @@ Namespace ExcelHelper
         ''' Sends dt to the browser as an Excel download named fileName: an HTML table in charset
         ''' (Nothing: UTF-8). title goes above it and footer below; showHeader writes the column
         ''' names; columns picks and orders them (Nothing: all); border and cellPadding are the
-        ''' table's; textColumns lists 1-based columns that Excel keeps as text ("1,3");
+        ''' table's; textColumns lists 1-based columns that a spreadsheet keeps as text ("1,3");
         ''' headerStyle and rowStyle style their rows. endResponse ends the response; otherwise
         ''' the rest of the request runs but writes nothing more.
         ''' </summary>
@@ -32,7 +32,7 @@ Namespace ExcelHelper
             For Each row As DataRow In dt.Rows
                 sb.Append("<tr style=""" & rowStyle & """>")
                 For i As Integer = 0 To columns.Length - 1
-                    sb.Append(If(asText.Contains(CStr(i + 1)), "<td style=""mso-number-format:'\@'"">", "<td>") &
+                    sb.Append(If(asText.Contains(CStr(i + 1)), "<td style=""mso-number-format:'\@'"" sdnum=""1033;0;@"">", "<td>") &
                               HttpUtility.HtmlEncode(row(columns(i)) & "") & "</td>")
                 Next
                 sb.Append("</tr>")

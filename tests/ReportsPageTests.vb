@@ -55,10 +55,10 @@ Public Class ReportsPageTests
         Assert.Equal({"....", "未撥入", "已撥入"}, s.Options("ddl_Status", True))
         s.Post("__EVENTTARGET=DDLRptName", "DDLRptName=0")
         Assert.Equal({"....", "未撥還", "已撥還"}, s.Options("ddl_Status", True))
-        Assert.DoesNotContain("disabled", s.Html.Split({"name=""BtnPrint"""}, StringSplitOptions.None)(1).Split(">"c)(0))
+        Assert.DoesNotMatch("name=""BtnPrint""[^>]*disabled", s.Html)
         s.Post("__EVENTTARGET=DDLCashInStatus", "DDLCashInStatus=0")
         Assert.Empty(s.Options("DDLBatNo"))
-        Assert.Contains("disabled", s.Html.Split({"name=""BtnPrint"""}, StringSplitOptions.None)(1).Split(">"c)(0))
+        Assert.Matches("name=""BtnPrint""[^>]*disabled", s.Html)
     End Sub
 
     <Fact>
