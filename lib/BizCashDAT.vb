@@ -66,7 +66,7 @@ Namespace BIZ.Cash.DAT
             Dim f As SqlFilter = VoucherFilter(year, kind, bDate, eDate, rptType, bgtDep, workDep, plan, outlay, payName, subMemo, status, workUserNo)
             f.Add("M.csCode={0}", csCode)
             Return f.GetDT("SELECT CAST(M.acmDate AS varchar(10)) AS acmDate, M.acmWordNum, P.PayName, P.acpSubMemo, P.acpMoney," &
-                           " M.acmWorkUserNo, M.acmStatus" & PayFrom, "ORDER BY M.acmDate, M.acmWordNum")
+                           " M.acmWorkUserNo, M.acmStatus" & PayFrom, "ORDER BY M.acmDate, M.acmWordNum, P.PayName")
         End Function
     End Class
 
@@ -95,7 +95,7 @@ Namespace BIZ.Cash.DAT
             dt.Merge(f.GetDT("SELECT CAST(M.acmDate AS varchar(10)) AS CashDate, (SELECT MIN(A.oulOutlayName) FROM actOutlay V JOIN bgtOutlay A" &
                              " ON A.oulOutlayCode=V.acvOutlayCode WHERE V.acmYear=M.acmYear AND V.acmWordNum=M.acmWordNum) AS SubjectTitle," &
                              " P.acpSubMemo AS CashMemo, P.PayName, M.acmWorkUserNo, P.acpMoney * 0 AS MoneyIn, P.acpMoney AS MoneyOut1" & PayFrom))
-            dt.DefaultView.Sort = "CashDate, MoneyIn DESC"
+            dt.DefaultView.Sort = "CashDate, MoneyIn DESC, PayName"
             dt = dt.DefaultView.ToTable()
             dt.Columns.Add("MoneyLeft", GetType(Decimal))
             Dim left As Decimal = 0

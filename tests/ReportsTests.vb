@@ -14,7 +14,7 @@ Public Class ReportsTests
         s.Post("btn_Show=查詢")
         Dim rows As List(Of String()) = s.Rows("GridView1")
         Assert.Equal({"日期", "字號", "受款人", "摘要", "金額", "經手人", "狀態"}, rows(0))
-        Assert.Equal({"2026-12-03", "0001", "王小明", "文具", "1,200", "W01", "未撥還"}, rows(1))
+        Assert.Equal({"2026-12-03", "0001", "李大華", "影印", "300", "W01", "未撥還"}, rows(1))
         Assert.Equal({"115/12/01～115/12/31", "合計", "", "", "1,500", "", ""}, rows.Last())
     End Sub
 
@@ -45,7 +45,7 @@ Public Class ReportsTests
         Assert.Equal("cash01.xls", s.Download())
         Dim rows As List(Of String()) = s.Rows()
         Assert.Equal({"日期", "科目", "摘要", "受款人", "經手人", "收(貸)入", "支(借)出", "餘額"}, rows(0))
-        Assert.Equal("10000,8800,8500", Column(rows, 7))
+        Assert.Equal("10000,9700,8500", Column(rows, 7))
         s = Site.SignedIn("FrmPrint.aspx?MenuID=CASH01")
         s.Post("DDLRptName=1", "DDLPlan=115:A01", "BtnPrint=收支明細帳")
         Assert.Equal("10000", Column(s.Rows(), 7))
@@ -127,7 +127,7 @@ Public Class ReportsTests
     Public Sub Ledger_RunsTheBalanceInDateOrder()
         Dim all As DataTable = CashRptClass.GetCash01DT(115, "", "", "'A1'", "", "", "", "", -1, "", "0", "", "", "", "", "", "")
         Assert.Equal({"2026-12-01", "2026-12-03", "2026-12-03", "2026-12-10"}, all.Rows.Cast(Of DataRow).Select(Function(r) r("CashDate")))
-        Assert.Equal({10000D, 8800D, 8500D, 8000D}, all.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("MoneyLeft"))))
+        Assert.Equal({10000D, 9700D, 8500D, 8000D}, all.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("MoneyLeft"))))
         For Each plan As String In {"B01", "115:B01"}
             Dim one As DataTable = CashRptClass.GetCash01DT(115, "", "", "'A1'", "", "", plan, "", -1, "", "0", "", "", "", "", "", "")
             Assert.Equal({10000D, 9500D}, one.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("MoneyLeft"))))
