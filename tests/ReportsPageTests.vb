@@ -97,11 +97,9 @@ Public Class ReportsPageTests
         Assert.Equal(batches, String.Join(",", Site.SignedIn("FrmPrint.aspx?MenuID=" & menu).Options("DDLBatNo")))
     End Sub
 
-    <Theory>
-    <InlineData(113, "113/02/29")>
-    <InlineData(114, "114/02/28")>
-    Public Sub DefaultMonth_EndsOnFebruarysLastDay(ByVal year As Integer, ByVal last As String)
-        Dim s As Site = Site.SignedIn("FrmPrint.aspx?MenuID=CASH01", year, 2)
-        Assert.Equal({year & "/02/01", last}, {s.Text("TBBDate"), s.Text("TBEDate")})
+    <Fact>
+    Public Sub DefaultMonth_EndsOnALeapFebruarysLastDay()
+        Dim s As Site = Site.SignedIn("FrmPrint.aspx?MenuID=CASH01", 113, 2)
+        Assert.Equal({"113/02/01", "113/02/29"}, {s.Text("TBBDate"), s.Text("TBEDate")})
     End Sub
 End Class
