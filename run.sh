@@ -10,7 +10,7 @@ work=/tmp/cashrpt
 mkdir -p $work
 
 install() {
-  if ! command -v mcs fastcgi-mono-server4 nginx pg_ctlcluster >/dev/null; then
+  if ! { command -v mcs && command -v fastcgi-mono-server4 && command -v nginx && command -v pg_ctlcluster; } >/dev/null; then
     apt-get update -q
     DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql
   fi

@@ -30,8 +30,8 @@ Public Class FrmCashRePayRpt
         Dim crpMoneyTmp As Double = 0
         Dim crpRpMoneyTmp As Double = 0
         If dt.Rows.Count > 0 Then
-            Double.TryParse(dt.Compute("SUM(crpMoney)", ""), crpMoneyTmp)
-            Double.TryParse(dt.Compute("SUM(crpRpMoney)", ""), crpRpMoneyTmp)
+            Double.TryParse(dt.Compute("SUM(crpMoney)", "").ToString(), crpMoneyTmp)
+            Double.TryParse(dt.Compute("SUM(crpRpMoney)", "").ToString(), crpRpMoneyTmp)
 
         End If
         labcrpMoney.Text = IIf(crpMoneyTmp = 0, "0", crpMoneyTmp.ToString("#,#"))
