@@ -87,11 +87,9 @@ Public Class ReportsPageTests
         Assert.Equal({"領用控制簿", "撥還控制簿"}, s.Options("DDLRptName", True))
     End Sub
 
-    ''' <summary>mod=2: every batch; mod=5: the user's sorts; else the user's sorts when the kind has any.</summary>
+    ''' <summary>mod=2: every batch; else the user's sorts, only when the kind has any (mod=5 and mod=1 with sorts: CASH02 and CASH04 in the opening test).</summary>
     <Theory>
     <InlineData("T_MOD2", "1,2")>
-    <InlineData("CASH02", "1")>
-    <InlineData("CASH04", "1")>
     <InlineData("T_NOCODE", "1,2")>
     Public Sub ModFlag_LimitsTheBatches(ByVal menu As String, ByVal batches As String)
         Assert.Equal(batches, String.Join(",", Site.SignedIn("FrmPrint.aspx?MenuID=" & menu).Options("DDLBatNo")))
