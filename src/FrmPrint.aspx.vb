@@ -133,9 +133,6 @@ Partial Class FrmPrint
         ''--此段為Default User、Dep、Rank、Team Info
         intDefYear = Session("Default_Year")
         intDefMonth = Session("Default_Month")
-
-        intDefYear = Session("Default_Year")
-        intDefMonth = Session("Default_Month")
         strDefDepNo = Session("Default_UnitNo")
         strDefUserNo = Session("Default_UserNo")
         strDefUserName = Session("Default_UserName")
