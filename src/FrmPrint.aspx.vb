@@ -653,7 +653,7 @@ Partial Class FrmPrint
         If DDLBatNo.SelectedValue <> "" Then
             ' The code is looked up by year, batch and kind before the export, which receives
             ' it as text.
-            strCsCode = ReportCash1.GetCsCode(intDefYear, Val(DDLBatNo.SelectedValue), strCsmKind).ToString()
+            strCsCode = ReportCash1.GetCsCode(intDefYear, Val(DDLBatNo.SelectedValue), strCsmKind)
             ' Plan and outlay values go out with their prefixes still attached, unlike
             ' BtnPrint_Click, which strips them.
             ShowReport.PrintExcel(strRptName, _
@@ -735,8 +735,8 @@ Partial Class FrmPrint
         Dim strCsCode As String
         ''要加上年度，否則資料會有誤差。
         If DDLBatNo.SelectedValue <> "" Then
-            strCsCode = ReportCash1.GetCsCode(intDefYear, Val(DDLBatNo.SelectedValue), strCsmKind).ToString()
-            Dim dsDataset As New DataSet
+            strCsCode = ReportCash1.GetCsCode(intDefYear, Val(DDLBatNo.SelectedValue), strCsmKind)
+            Dim dsDataset As DataSet
 
             ' No date range is passed. The selected account number is the last argument.
             dsDataset = ShowReport.PrintExcel(strRptName, _
@@ -854,7 +854,7 @@ Partial Class FrmPrint
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub Cash01View2()
-        Dim objDT As New DataTable
+        Dim objDT As DataTable
 
         Dim _acmYear As Integer = intDefYear
         Integer.TryParse(DDLAcmYear.SelectedValue, _acmYear)
